@@ -26,6 +26,11 @@ Partial Public Class MainForm
 
         ' False lets ChkRulePermanentCheckedChanged act on user clicks.
         chkRulePermanent.Tag = False
+        ' Les menus de règles portent leur règle dans Tag (MnuGlobalRule, MnuLocalRule).
+        mnuDoNothing.Tag = clsFile.EgRule.DoNothing : mnuLDoNothing.Tag = clsFile.EgRule.DoNothing
+        mnuMostRecent.Tag = clsFile.EgRule.Copy : mnuLMostRecent.Tag = clsFile.EgRule.Copy
+        mnuLessRecent.Tag = clsFile.EgRule.KeepLessRecent : mnuLLessRecent.Tag = clsFile.EgRule.KeepLessRecent
+        mnuDelete.Tag = clsFile.EgRule.Delete : mnuLDelete.Tag = clsFile.EgRule.Delete
         SetTip(chkMem, "Sauvegarder les sources dans les listes")
 
         'define taskbar popup menu
@@ -376,12 +381,12 @@ Partial Public Class MainForm
         ' with its own earlier state and no new snapshot is written.
         If VpEmpreinteDir = "" Then
             StatusText("Empreinte de la source 1...")
-            ' The snapshot name is the full path of source 1 without ":" and "\", e.g. "C:\Data\"
+            ' The snapshot name is the full path of source 1 without ":", "\" and "/", e.g. "C:\Data\"
             ' gives "CData.xml" under SyncMX in the user's documents folder. SauvDiff builds the
             ' same name, so both formulas must stay identical.
             VlFile1 = New FileStream(Path.Combine(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), _
                                                 "SyncMX"), _
-                                      VlSource1.FullName.Replace(":", "").Replace("\", "") & ".xml"), _
+                                      VlSource1.FullName.Replace(":", "").Replace("\", "").Replace("/", "") & ".xml"), _
                           FileMode.Create)
             VlWrite1 = New XmlTextWriter(VlFile1, Nothing)
             VlSerialize.Serialize(VlWrite1, VmListe1)
@@ -1197,7 +1202,7 @@ Partial Public Class MainForm
     End Sub
 
     Public Sub SauvDiff(ByVal VpSilent As Boolean)
-        Dim VlEmpreinte As String = New DirectoryInfo(cboSource1.Text).FullName.Replace(":", "").Replace("\", "")
+        Dim VlEmpreinte As String = New DirectoryInfo(cboSource1.Text).FullName.Replace(":", "").Replace("\", "").Replace("/", "")
         Dim VlFile As String = Path.Combine(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "SyncMX"), VlEmpreinte & ".xml")
 
         If File.Exists(VlFile) Then
