@@ -61,7 +61,7 @@ Public Class clsFileCopy
 
 
     Private Declare Function SHGetFileInfo Lib "shell32.dll" Alias "SHGetFileInfo" _
-        (ByVal pszPath As String, ByVal dwFileAttributes As UInt16, ByRef psfi As SHFILEINFO, ByVal cbSizeFileInfo As UInt16, ByVal uFlags As UInt16) As IntPtr
+        (<MarshalAs(UnmanagedType.LPStr)> ByVal pszPath As String, ByVal dwFileAttributes As UInt16, ByRef psfi As SHFILEINFO, ByVal cbSizeFileInfo As UInt16, ByVal uFlags As UInt16) As IntPtr
 
     Private Declare Unicode Function SHFileOperation Lib "shell32.dll" (ByRef lpFileOp As SHFILEOPSTRUCT) As Integer
 

@@ -4,7 +4,7 @@ Public Class clsInteraction
     Public Event eMsgReceived(ByVal VpPath As String)
 
 #Region "APIs"
-    Private Declare Function GlobalAddAtom Lib "kernel32" Alias "GlobalAddAtomA" (ByVal lpString As String) As UShort
+    Private Declare Function GlobalAddAtom Lib "kernel32" Alias "GlobalAddAtomA" (<MarshalAs(UnmanagedType.LPStr)> ByVal lpString As String) As UShort
     Private Declare Function GlobalGetAtomName Lib "kernel32" Alias "GlobalGetAtomNameA" (ByVal nAtom As UShort, ByVal lpBuffer As StringBuilder, ByVal nSize As Integer) As Integer
     Private Declare Function GlobalDeleteAtom Lib "kernel32" (ByVal nAtom As UShort) As UShort
     Private Declare Function PostMessage Lib "user32" Alias "PostMessageA" (ByVal hwnd As Long, ByVal wMsg As Integer, ByVal wParam As Integer, ByVal lParam As Integer) As Integer

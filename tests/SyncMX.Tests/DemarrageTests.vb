@@ -1,0 +1,54 @@
+'J1, J2, J3 : démarrage, démarrage sur un dossier, seconde instance
+Public Class DemarrageTests
+    Implements IDisposable
+
+    Public Sub New()
+        Outils.Reinitialiser()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each VlForm As Form In Application.OpenForms.Cast(Of Form).ToList
+            Outils.Fermer(VlForm)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub J1_Demarrage_charge_recents_reglages_et_journal()
+        Dim VlRecent As String = Outils.Dossier()
+        File.AppendAllText(Outils.VgDir & "/SyncMX.ini", "[cboSource1]" & vbLf & "1=" & VlRecent & vbLf & "[Recents]" & vbLf & "cboSource1=" & VlRecent & vbLf)
+        File.WriteAllText(Outils.VgDir & "/SyncMX.ini", File.ReadAllText(Outils.VgDir & "/SyncMX.ini").Replace("ShowSize=True", "ShowSize=False"))
+
+        Dim VlForm As MainForm = Outils.Demarrer()
+
+        Assert.Equal("SyncMX", VlForm.Text)
+        Assert.Contains(VlRecent, VlForm.cboSource1.Items.Cast(Of Object).Select(Function(o) o.ToString))
+        Assert.Equal(VlRecent, VlForm.cboSource1.Text)
+        Assert.False(Options.VgSettings.ShowSize)
+        Assert.True(Directory.Exists(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "SyncMX")))
+        Assert.Contains("SyncMX a démarré avec succès.", File.ReadAllText(Outils.VgDir & "/SyncMX.log"))
+    End Sub
+
+    <Fact>
+    Public Sub J2_Demarrage_sur_un_dossier()
+        Dim VlDir As String = Outils.Dossier()
+
+        Dim VlForm As MainForm = Outils.Demarrer(VlDir)
+
+        Assert.Equal(VlDir, VlForm.cboSource1.Text)
+        Assert.False(DirectCast(Outils.Champ(VlForm, "mnuSynchro"), ToolStripMenuItem).Enabled)
+        Assert.False(DirectCast(Outils.Champ(VlForm, "btSynchroT"), ToolStripItem).Enabled)
+    End Sub
+
+    <Fact>
+    Public Sub J3_Message_d_une_seconde_instance()
+        Dim VlForm As MainForm = Outils.Demarrer()
+        Dim VlDir As String = Outils.Dossier()
+        Dim VlAtom As UShort = GetType(clsInteraction).GetMethod("GlobalAddAtom", Reflection.BindingFlags.Static Or Reflection.BindingFlags.NonPublic).Invoke(Nothing, {VlDir})
+
+        Outils.Appel(VlForm, "WndProc", Message.Create(VlForm.Handle, 1024, IntPtr.Zero, New IntPtr(VlAtom)))
+
+        Assert.Equal(VlDir, VlForm.cboSource2.Text)
+        Assert.False(DirectCast(Outils.Champ(VlForm, "mnuSynchro"), ToolStripMenuItem).Enabled)
+    End Sub
+
+End Class
