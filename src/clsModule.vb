@@ -271,6 +271,7 @@ Public Class clsModule
             VlReq = WebRequest.Create(CgURL1)
             VlStream = VlReq.GetResponse().GetResponseStream()
             VlStream.Read(VlBytes, 0, 19)
+            VlStream.Close()
             VgRemoteDate = CDate(New ASCIIEncoding().GetString(VlBytes))
             If File.GetLastWriteTimeUtc(Application.ExecutablePath) < VgRemoteDate Then
                 VgTray.Visible = True
