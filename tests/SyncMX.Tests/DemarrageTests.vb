@@ -29,6 +29,28 @@ Public Class DemarrageTests
     End Sub
 
     <Fact>
+    Public Sub J1_Fichier_requis_introuvable_arrete_le_programme()
+        Dim VlCopie As String = Outils.Dossier()
+        For Each VlFile As String In Directory.GetFiles(Outils.VgDir)
+            File.Copy(VlFile, VlCopie & Path.GetFileName(VlFile))
+        Next
+        File.Delete(VlCopie & "SyncMX.chm")
+        Dim VlInfo As New ProcessStartInfo("mono", "SyncMX.exe") With {.WorkingDirectory = VlCopie, .UseShellExecute = False}
+        VlInfo.EnvironmentVariables("http_proxy") = "http://127.0.0.1:9"   'serveur injoignable
+
+        Using VlProcess As Process = Process.Start(VlInfo)
+            Dim VlLimite As Date = Now.AddSeconds(30)
+            While Not (File.Exists(VlCopie & "SyncMX.log") AndAlso File.ReadAllText(VlCopie & "SyncMX.log").Contains("impossible de trouver \SyncMX.chm")) AndAlso Now < VlLimite
+                Threading.Thread.Sleep(200)
+            End While
+            Assert.False(VlProcess.HasExited)   'l'avertissement attend l'utilisateur
+            VlProcess.Kill()
+        End Using
+        Assert.Contains("SyncMX n'a pas pu démarrer correctement (impossible de trouver \SyncMX.chm).", File.ReadAllText(VlCopie & "SyncMX.log"))
+        Assert.False(File.ReadAllText(VlCopie & "SyncMX.log").Contains("démarré avec succès"))
+    End Sub
+
+    <Fact>
     Public Sub J2_Demarrage_sur_un_dossier()
         Dim VlDir As String = Outils.Dossier()
 
