@@ -1179,7 +1179,7 @@ Partial Public Class MainForm
         GestBar(prgAvance, -1, True)
         ' Only the 1-to-2 list is archived, stored without compression. Each entry is named by its
         ' relative path and keeps the file's last write time.
-        Using ostream As FileStream = File.OpenWrite(Path.Combine(VpOutputDir, VpEmpreinte & ".zip"))
+        Using ostream As FileStream = File.Create(Path.Combine(VpOutputDir, VpEmpreinte & ".zip"))
             Using zWriter As IWriter = WriterFactory.Open(ostream, SharpCompress.Common.ArchiveType.Zip, _
                                                           New WriterOptions(SharpCompress.Common.CompressionType.None))
                 For Each VlStr As String In VlFiles12
