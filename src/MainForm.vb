@@ -94,7 +94,6 @@ Partial Public Class MainForm
         If (VpCbo.Text.Trim <> "") And VpCbo.Items.IndexOf(VpCbo.Text) < 0 Then
             ' Only a path not yet in the list is added, so repeated picks do not duplicate it.
             VpCbo.Items.Add(VpCbo.Text)
-            VpCbo.Tag = VpCbo.Text
             VpCbo.SelectedIndex = VpCbo.Items.Count - 1
 
             'Keep record ?
