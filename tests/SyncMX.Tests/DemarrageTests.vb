@@ -1,16 +1,6 @@
 'J1, J2, J3 : démarrage, démarrage sur un dossier, seconde instance
 Public Class DemarrageTests
-    Implements IDisposable
-
-    Public Sub New()
-        Outils.Reinitialiser()
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        For Each VlForm As Form In Application.OpenForms.Cast(Of Form).ToList
-            Outils.Fermer(VlForm)
-        Next
-    End Sub
+    Inherits TestsFenetre
 
     <Fact>
     Public Sub J1_Demarrage_charge_recents_reglages_et_journal()

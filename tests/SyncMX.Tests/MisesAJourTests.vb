@@ -3,24 +3,21 @@ Imports System.Net
 Imports UpdateServer
 
 Public Class MisesAJourTests
-    Implements IDisposable
+    Inherits TestsFenetre
 
     Private ReadOnly VmSite As String = Outils.Dossier()
     Private ReadOnly VmServeur As New clsUpdateServer(VmSite, 0)
 
     Public Sub New()
-        Outils.Reinitialiser()
         Outils.VgMessages.Clear()
         File.Delete(Outils.VgDir & "/Historique.txt")
         VmServeur.Start()
         WebRequest.DefaultWebProxy = New WebProxy("http://127.0.0.1:" & VmServeur.Port)
     End Sub
 
-    Public Sub Dispose() Implements IDisposable.Dispose
+    Public Overrides Sub Dispose()
         VmServeur.Stop()
-        For Each VlForm As Form In Application.OpenForms.Cast(Of Form).ToList
-            Outils.Fermer(VlForm)
-        Next
+        MyBase.Dispose()
     End Sub
 
     Private Sub Publier(ByVal VpRel As String, ByVal VpText As String)

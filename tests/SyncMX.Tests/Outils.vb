@@ -104,3 +104,17 @@ Public Class Outils
 #End Region
 
 End Class
+
+'Base des classes de test : fichiers du programme remis à neuf avant chaque test, fenêtres fermées après
+Public MustInherit Class TestsFenetre
+    Implements IDisposable
+
+    Public Sub New()
+        Outils.Reinitialiser()
+    End Sub
+
+    Public Overridable Sub Dispose() Implements IDisposable.Dispose
+        Application.OpenForms.Cast(Of Form).ToList.ForEach(AddressOf Outils.Fermer)
+    End Sub
+
+End Class

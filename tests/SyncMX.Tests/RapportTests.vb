@@ -1,19 +1,14 @@
 'J12 à J15 : grille du rapport, doublons, Explorer, sauvegarde différentielle
 Public Class RapportTests
-    Implements IDisposable
+    Inherits TestsFenetre
 
     Private Shared ReadOnly VmDate As New Date(2020, 1, 1, 10, 0, 0, DateTimeKind.Utc)
     Private VmForm As MainForm, VmGrid As Object, VmTree As TreeView
 
     Public Sub New()
-        Outils.Reinitialiser()
         VmForm = Outils.Demarrer()
         VmGrid = Outils.Champ(VmForm, "grdReport")
         VmTree = Outils.Champ(VmForm, "tvwDirectory")
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Outils.Fermer(VmForm)
     End Sub
 
     'Une source : "chemin" (1 octet) ou "chemin=taille", datés VmDate + VpDays ("eq..." : VmDate)

@@ -1,17 +1,9 @@
 'J4, J16, J17, J19, J20 : sources et récents, options, panneaux, aide, fenêtre
 Public Class ReglagesTests
-    Implements IDisposable
+    Inherits TestsFenetre
 
     Private ReadOnly VmIni As String = Outils.VgDir & "/SyncMX.ini"
     Private ReadOnly VmLog As String = Outils.VgDir & "/SyncMX.log"
-
-    Public Sub New()
-        Outils.Reinitialiser()
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Application.OpenForms.Cast(Of Form).ToList.ForEach(AddressOf Outils.Fermer)
-    End Sub
 
     'L'utilisateur choisit une entrée
     Private Shared Sub Choisir(ByVal VpCbo As ComboBox, ByVal VpIndex As Integer)

@@ -1,6 +1,6 @@
 'J7, J8, J9 : règle du fichier, règles de répertoire, actions immédiates
 Public Class ReglesTests
-    Implements IDisposable
+    Inherits TestsFenetre
 
     Private ReadOnly VmD1 As Date = #1/1/2020#, VmD2 As Date = #1/2/2020#
     Private ReadOnly VmRoot1 As String = Outils.Dossier(), VmRoot2 As String = Outils.Dossier()
@@ -8,7 +8,6 @@ Public Class ReglesTests
 
     'Deux sources comparées : a plus récent sur 1, b égal, sub\c seul sur 1, sub\d plus récent sur 2, sub\e et g seuls sur 2, sub\deep\f seul sur 1
     Public Sub New()
-        Outils.Reinitialiser()
         Outils.Fichier(VmRoot1, "a.txt", "1", VmD2) : Outils.Fichier(VmRoot2, "a.txt", "2", VmD1)
         Outils.Fichier(VmRoot1, "b.txt", "b", VmD1) : Outils.Fichier(VmRoot2, "b.txt", "b", VmD1)
         Outils.Fichier(VmRoot1, "sub/c.txt", "c", VmD1) : Outils.Fichier(VmRoot1, "sub/deep/f.txt", "f", VmD1)
@@ -18,12 +17,6 @@ Public Class ReglesTests
         VmForm.cboSource1.Text = VmRoot1
         VmForm.cboSource2.Text = VmRoot2
         Outils.Cliquer(VmForm, "mnuCompare")
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        For Each VlForm As Form In Application.OpenForms.Cast(Of Form).ToList
-            Outils.Fermer(VlForm)
-        Next
     End Sub
 
 #Region "Outils"
