@@ -17,7 +17,6 @@ Public Class Outils
 
     'Fichiers du programme remis à leur état livré
     Public Shared Sub Reinitialiser()
-        If Not File.Exists(VgDir & "/SyncMX.ini.orig") Then File.Copy(VgDir & "/SyncMX.ini", VgDir & "/SyncMX.ini.orig")
         File.Copy(VgDir & "/SyncMX.ini.orig", VgDir & "/SyncMX.ini", True)
         File.Delete(VgDir & "/SyncMX.cfg")
         File.Delete(VgDir & "/SyncMX.log")

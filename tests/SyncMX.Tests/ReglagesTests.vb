@@ -76,18 +76,18 @@ Public Class ReglagesTests
     <Fact>
     Public Sub J16_Options_sauvegardees_appliquees_et_rechargees()
         'HKEY_CLASSES_ROOT : registre machine de Mono, ici dans /tmp
-        Dim VlReg As String = Path.GetTempPath & "syncmx-registre"
+        Dim VlReg As String = Outils.Dossier()
         Environment.SetEnvironmentVariable("MONO_REGISTRY_PATH", VlReg)
-        Directory.CreateDirectory(VlReg & "/ClassesRoot/folder/shell")
+        Directory.CreateDirectory(VlReg & "ClassesRoot/folder/shell")
         Dim VlA As String = Outils.Dossier(), VlB As String = Outils.Dossier()
         Outils.Fichier(VlA, "a.txt", "aa", Date.UtcNow)
         Outils.Fichier(VlB, "a.txt", "bb", Date.UtcNow.AddDays(1))
         Dim VlForm As MainForm = Outils.Demarrer()
 
-        'Cases inversées (sauf CheckForUpdate), décalage -3, tolérance 5, critère de taille
+        'Cases inversées (sauf CheckForUpdate et RestoreSize, vu par J20), décalage -3, tolérance 5, critère de taille
         Regler(VlForm, Sub(VpDlg)
                            For Each VlCtl As Object In Outils.Champ(VpDlg, "grpOptions").Controls
-                               If TypeOf VlCtl Is CheckBox AndAlso VlCtl.Tag <> "CheckForUpdate" Then VlCtl.Checked = Not VlCtl.Checked
+                               If TypeOf VlCtl Is CheckBox AndAlso VlCtl.Tag <> "CheckForUpdate" AndAlso VlCtl.Tag <> "RestoreSize" Then VlCtl.Checked = Not VlCtl.Checked
                            Next
                            Outils.Champ(VpDlg, "nudTimeOffset").Value = -3
                            Outils.Champ(VpDlg, "nudTimeTolerance").Value = 5
@@ -159,6 +159,7 @@ Public Class ReglagesTests
 
     <Fact>
     Public Sub J20_Fenetre_restauree_et_Quitter()
+        File.WriteAllText(VmIni, File.ReadAllText(VmIni).Replace("RestoreSize=False", "RestoreSize=True"))
         Dim VlForm As MainForm = Outils.Demarrer()
         VlForm.Size = New Size(800, 600)
         Outils.Fermer(VlForm)
