@@ -44,7 +44,7 @@ Partial Class Options
         Me.grpOptions.Controls.AddRange(New System.Windows.Forms.Control() {Me.chkProgression, Me.chkIgnoreSymlink, Me.chkCasse, Me.chkMatchSize, Me.chkAutoShow, Me.chkShowSize, Me.chkRestoreSize, Me.chkSavePaths, Me.chkLoadRecents, Me.chkCheckForUpdate, Me.chkShellIntegration, Me.chkRule1, Me.chkRule2, Me.chkRule3, Me.chkRule4, Me.lblTimeOffset, Me.nudTimeOffset, Me.lblTimeTolerance, Me.nudTimeTolerance, Me.lblCritere, Me.cboCritere})
         Me.grpOptions.Location = New System.Drawing.Point(12, 6)
         Me.grpOptions.Name = "grpOptions"
-        Me.grpOptions.Size = New System.Drawing.Size(600, 282)
+        Me.grpOptions.Size = New System.Drawing.Size(600, 296)
         Me.grpOptions.TabIndex = 0
         Me.grpOptions.TabStop = False
         '
@@ -236,7 +236,7 @@ Partial Class Options
         '
         'btOK
         '
-        Me.btOK.Location = New System.Drawing.Point(456, 296)
+        Me.btOK.Location = New System.Drawing.Point(456, 310)
         Me.btOK.Name = "btOK"
         Me.btOK.Size = New System.Drawing.Size(75, 23)
         Me.btOK.Text = "OK"
@@ -244,7 +244,7 @@ Partial Class Options
         '
         'btCancel
         '
-        Me.btCancel.Location = New System.Drawing.Point(537, 296)
+        Me.btCancel.Location = New System.Drawing.Point(537, 310)
         Me.btCancel.Name = "btCancel"
         Me.btCancel.Size = New System.Drawing.Size(75, 23)
         Me.btCancel.Text = "Annuler"
@@ -254,7 +254,7 @@ Partial Class Options
         '
         Me.AcceptButton = Me.btOK
         Me.CancelButton = Me.btCancel
-        Me.ClientSize = New System.Drawing.Size(624, 331)
+        Me.ClientSize = New System.Drawing.Size(624, 345)
         Me.Controls.Add(Me.grpOptions)
         Me.Controls.Add(Me.btOK)
         Me.Controls.Add(Me.btCancel)
