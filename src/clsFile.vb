@@ -55,8 +55,8 @@ Public Class clsFile
 #Region "Méthodes"
     Public Sub SetDateModif(ByVal VpDate As Date, ByVal VpRoot As String)
         If VpRoot = "" Then VpRoot = Root
-        File.SetLastWriteTimeUtc(VpRoot & Path, VpDate.ToUniversalTime)
         DateModif = VpDate.ToUniversalTime
+        File.SetLastWriteTimeUtc(VpRoot & Path, DateModif)
     End Sub
 
     'Supprime un fichier, même en lecture seule

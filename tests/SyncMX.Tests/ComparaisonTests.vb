@@ -44,16 +44,6 @@ Public Class ComparaisonTests
         Return If(VpRow < VlGrd.RowsCount, Convert.ToString(VlGrd(VpRow, VpCol).Value), Nothing)
     End Function
 
-    'Titre de la section du rapport qui liste ce fichier ("" s'il n'y est pas)
-    Private Function Section(ByVal VpPath As String) As String
-        Dim VlTitre As String = "", VlI As Integer = 0
-        Do While Grille(VlI) IsNot Nothing
-            If Grille(VlI).StartsWith("Fichiers à") Then VlTitre = Grille(VlI)
-            If Grille(VlI) = VpPath Then Return VlTitre
-            VlI += 1
-        Loop
-        Return ""
-    End Function
 #End Region
 
 #Region "Jobs"
@@ -71,7 +61,7 @@ Public Class ComparaisonTests
         Assert.Equal("Racine", VlRacine.Text)
         Assert.Equal({"d1", "e0"}, VlRacine.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text & n.ImageIndex).OrderBy(Function(s) s))
         Assert.Equal({"4 fichiers à synchroniser", "4 Ko"}, {Grille(1), Grille(1, 1)})
-        Assert.Equal({Cm12, Cm12, Cm21, Cm21}, {"d\n1.txt", "d\u1.txt", "d\n2.txt", "d\u2.txt"}.Select(AddressOf Section))
+        Assert.Equal({Cm12, Cm12, Cm21, Cm21}, {"d\n1.txt", "d\u1.txt", "d\n2.txt", "d\u2.txt"}.Select(Function(VlPath) Outils.Section(VmForm, VlPath)))
         Assert.Equal({Cm1, Cm2, Nothing}, {Grille(8), Grille(9), Grille(10)})
         Assert.True(DirectCast(Outils.Champ(VmForm, "grpReport"), Control).Visible)
     End Sub
@@ -163,7 +153,7 @@ Public Class ComparaisonTests
 
         Assert.Equal(VpEtat, Etat(1, "f.txt"))
         Assert.Equal({clsFile.EgStatus.MostRecent, clsFile.EgStatus.LessRecent, clsFile.EgStatus.OnlyMe, clsFile.EgStatus.Equal}(VpEtat), Etat(2, "f.txt"))
-        Assert.Equal({Cm21, Cm12, "", ""}(VpEtat), Section("f.txt"))
+        Assert.Equal({Cm21, Cm12, "", ""}(VpEtat), Outils.Section(VmForm, "f.txt"))
     End Sub
 
     <Theory>
@@ -195,7 +185,7 @@ Public Class ComparaisonTests
 
         Outils.Appel(VmForm, "ShowReport")
 
-        Assert.Equal({VpSection, VpSection, VpSectionMoins}, {"MostRecent", "OnlyMe", "LessRecent"}.Select(AddressOf Section))
+        Assert.Equal({VpSection, VpSection, VpSectionMoins}, {"MostRecent", "OnlyMe", "LessRecent"}.Select(Function(VlPath) Outils.Section(VmForm, VlPath)))
     End Sub
 
     <Theory>

@@ -51,6 +51,17 @@ Public Class Outils
         Application.DoEvents()
     End Sub
 
+    'Titre de la section du récapitulatif qui porte ce chemin ("" s'il n'y est pas)
+    Public Shared Function Section(ByVal VpForm As Form, ByVal VpPath As String) As String
+        Dim VlGrid As Object = Champ(VpForm, "grdReport"), VlTitre As String = ""
+        For VlI As Integer = 0 To VlGrid.RowsCount - 1
+            Dim VlCell As Object = VlGrid(VlI, 0)
+            If VlCell.BackColor = Color.Yellow Then VlTitre = VlCell.Value
+            If VlCell.Value = VpPath Then Return VlTitre
+        Next
+        Return ""
+    End Function
+
     'Méthode privée de la fenêtre
     Public Shared Function Appel(ByVal VpObj As Object, ByVal VpName As String, ParamArray VpArgs() As Object) As Object
         Return VpObj.GetType.GetMethod(VpName, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).Invoke(VpObj, VpArgs)

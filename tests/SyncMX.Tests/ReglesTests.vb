@@ -35,17 +35,6 @@ Public Class ReglesTests
         Return Outils.Champ(VmForm, "lvwFiles")
     End Function
 
-    'Section du rapport qui porte ce chemin ("" s'il n'y est pas)
-    Private Function Section(ByVal VpPath As String) As String
-        Dim VlGrid As Object = Outils.Champ(VmForm, "grdReport"), VlTitre As String = ""
-        For VlI As Integer = 0 To VlGrid.RowsCount - 1
-            Dim VlCell As Object = VlGrid(VlI, 0)
-            If VlCell.BackColor = Color.Yellow Then VlTitre = VlCell.Value
-            If VlCell.Value = VpPath Then Return VlTitre
-        Next
-        Return ""
-    End Function
-
     Private Function Regles() As String
         Dim VlCfg As String = Outils.VgDir & "/SyncMX.cfg"
         Return If(File.Exists(VlCfg), File.ReadAllText(VlCfg), "")
@@ -59,17 +48,17 @@ Public Class ReglesTests
         Outils.Appel(VmForm, "BtRuleActivate", Nothing, Nothing)
         Liste.Items.Cast(Of ListViewItem).First(Function(i) i.Text = "a.txt").Selected = True
         Assert.True(Outils.Champ(VmForm, "optMostRecent").Checked)
-        Assert.Equal("Fichiers à copier de 1 vers 2", Section("a.txt"))
+        Assert.Equal("Fichiers à copier de 1 vers 2", Outils.Section(VmForm, "a.txt"))
 
         'Une autre règle déplace le fichier dans le rapport
         Outils.Champ(VmForm, "optLessRecent").PerformClick()
-        Assert.Equal("Fichiers à copier de 2 vers 1", Section("a.txt"))
+        Assert.Equal("Fichiers à copier de 2 vers 1", Outils.Section(VmForm, "a.txt"))
 
         'Toujours utiliser cette action : la ligne de SyncMX.cfg vaut à la comparaison suivante, décocher la retire
         Outils.Champ(VmForm, "chkRulePermanent").Checked = True
         Assert.Contains("a.txt:KeepLessRecent", Regles())
         Outils.Cliquer(VmForm, "mnuCompare")
-        Assert.Equal("Fichiers à copier de 2 vers 1", Section("a.txt"))
+        Assert.Equal("Fichiers à copier de 2 vers 1", Outils.Section(VmForm, "a.txt"))
 
         Noeud("")
         Liste.Items.Cast(Of ListViewItem).First(Function(i) i.Text = "a.txt").Selected = True
@@ -84,13 +73,13 @@ Public Class ReglesTests
         Noeud("sub")
         Outils.Repondre(Outils.Bouton(DialogResult.Yes))
         Outils.Cliquer(VmForm, "mnuDelete")
-        Assert.Equal("Fichiers à supprimer sur 1", Section("sub\deep\f.txt"))
-        Assert.Equal("Fichiers à supprimer sur 2", Section("sub\e.txt"))
+        Assert.Equal("Fichiers à supprimer sur 1", Outils.Section(VmForm, "sub\deep\f.txt"))
+        Assert.Equal("Fichiers à supprimer sur 2", Outils.Section(VmForm, "sub\e.txt"))
 
         'Règle locale sur les fichiers listés
         Noeud("")
         Outils.Cliquer(VmForm, "mnuLLessRecent")
-        Assert.Equal("Fichiers à copier de 2 vers 1", Section("a.txt"))
+        Assert.Equal("Fichiers à copier de 2 vers 1", Outils.Section(VmForm, "a.txt"))
 
         'Règle permanente de répertoire : ligne <DIR>, appliquée à la comparaison suivante
         Noeud("sub")
@@ -98,8 +87,8 @@ Public Class ReglesTests
         Outils.Cliquer(VmForm, "mnuDoNothingPermanent")
         Assert.Contains("<DIR>:sub\:DoNothing", Regles())
         Outils.Cliquer(VmForm, "mnuCompare")
-        Assert.Equal("", Section("sub\c.txt"))
-        Assert.Equal("Fichiers à copier de 1 vers 2", Section("a.txt"))
+        Assert.Equal("", Outils.Section(VmForm, "sub\c.txt"))
+        Assert.Equal("Fichiers à copier de 1 vers 2", Outils.Section(VmForm, "a.txt"))
     End Sub
 
     <Fact>
@@ -122,16 +111,16 @@ Public Class ReglesTests
         Outils.Cliquer(VmForm, "mnuDeleteDir")
         Assert.False(Directory.Exists(VmRoot1 & "sub") OrElse Directory.Exists(VmRoot2 & "sub"))
         Assert.Empty(Liste.Items)
-        Assert.Equal("", Section("sub\c.txt"))
+        Assert.Equal("", Outils.Section(VmForm, "sub\c.txt"))
 
         'Fichiers listés supprimés des deux côtés
         Assert.Empty(Noeud("").Nodes)
-        Assert.Equal("Fichiers à copier de 2 vers 1", Section("g.txt"))
+        Assert.Equal("Fichiers à copier de 2 vers 1", Outils.Section(VmForm, "g.txt"))
         Outils.Repondre(Outils.Bouton(DialogResult.Yes))
         Outils.Cliquer(VmForm, "mnuDeleteFiles")
         Assert.False(File.Exists(VmRoot1 & "a.txt") OrElse File.Exists(VmRoot2 & "a.txt") OrElse File.Exists(VmRoot2 & "g.txt"))
         Assert.Empty(Liste.Items)
-        Assert.Equal("", Section("g.txt"))
+        Assert.Equal("", Outils.Section(VmForm, "g.txt"))
     End Sub
 
     'La règle d'un fichier neuf : sa ligne de SyncMX.cfg, celle de son répertoire, sinon copie
