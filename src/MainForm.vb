@@ -1577,6 +1577,8 @@ Partial Public Class MainForm
         CboSourceLeave(cboSource1, e)
         FindDoublons(cboSource1.Text, VmListe1, 1)
         Fige(False, False)
+        tvwDirectory.Enabled = True
+        grdReport.Enabled = True
     End Sub
 
     Public Sub MnuDoublons2Activate(ByVal sender As Object, ByVal e As EventArgs)
@@ -1586,6 +1588,8 @@ Partial Public Class MainForm
         CboSourceLeave(cboSource2, e)
         FindDoublons(cboSource2.Text, VmListe2, 2)
         Fige(False, False)
+        tvwDirectory.Enabled = True
+        grdReport.Enabled = True
     End Sub
 
     Public Sub MnuSauvDiffCurClick(ByVal sender As Object, ByVal e As EventArgs)
@@ -1661,8 +1665,8 @@ Partial Public Class MainForm
         btCompare.Enabled = Not VpDisabled
         btCompareChain.Enabled = Not VpDisabled
         btCancel.Enabled = VpDisabled
-        ' AndSynchro False keeps sync, tree and report locked, as after a failed compare or a
-        ' duplicate search.
+        ' AndSynchro False keeps sync, tree and report locked, as after a failed compare; a
+        ' duplicate search unlocks the tree and report itself.
         mnuSynchro.Enabled = Not VpDisabled And AndSynchro
         btSynchroT.Enabled = Not VpDisabled And AndSynchro
         btSynchroP.Enabled = Not VpDisabled And AndSynchro

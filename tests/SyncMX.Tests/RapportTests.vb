@@ -174,6 +174,7 @@ Public Class RapportTests
         VmForm.cboSource1.Text = VlS1
         Outils.Cliquer(VmForm, "mnuDoublons1")
 
+        Assert.Equal({True, True, False}, {CBool(VmGrid.Enabled), VmTree.Enabled, CBool(Outils.Champ(VmForm, "mnuSynchro").Enabled)})
         Assert.Equal({2, 2, 0}, {Noeud("a").ImageIndex, Noeud("b").ImageIndex, Noeud("e").ImageIndex})
         Souris("OnMouseUp", 3, 0, MouseButtons.Right)
         Dim VlItems = DirectCast(Outils.Champ(VmForm, "cmnuGrd2"), ContextMenuStrip).Items.Cast(Of ToolStripMenuItem).OrderBy(Function(VlI) VlI.Text).ToList
