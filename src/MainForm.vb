@@ -1105,9 +1105,9 @@ Partial Public Class MainForm
             GetPrivateProfileString(VpCbo.Name, VlKey.ToString, "", VlIni, VlIni.Capacity, Application.StartupPath & "\SyncMX.ini")
             If VlIni.ToString = "" Then Exit Do
 
-            ' The comparison ignores case. With no match, VlKey ends on the first free number,
-            ' e.g. keys 1-3 in use give 4.
-            If VlIni.ToString.ToUpper = VpCbo.Text.ToUpper Then VlExist = True Else VlKey += 1
+            ' The comparison ignores case and a match ends the search. With no match, VlKey ends on
+            ' the first free number, e.g. keys 1-3 in use give 4.
+            If VlIni.ToString.ToUpper = VpCbo.Text.ToUpper Then VlExist = True : Exit Do Else VlKey += 1
         Loop
 
         If VlExist = False Then WritePrivateProfileString(VpCbo.Name, VlKey.ToString, VpCbo.Text, Application.StartupPath & "\SyncMX.ini")

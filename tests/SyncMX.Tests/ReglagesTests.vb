@@ -71,6 +71,10 @@ Public Class ReglagesTests
         Outils.Cliquer(VlForm, "mnuDeleteRecents")
         Assert.Equal({1, 1}, {VlForm.cboSource1.Items.Count, VlForm.cboSource2.Items.Count})
         Assert.DoesNotContain("[cboSource", File.ReadAllText(VmIni))
+        'Déjà enregistré depuis (à la casse près) : le récent n'est pas écrit deux fois
+        File.AppendAllText(VmIni, "[cboSource1]" & vbLf & "1=" & VlA.ToUpper & vbLf)
+        Parcourir(VlForm.cboSource1, VlA)
+        Assert.EndsWith("[cboSource1]" & vbLf & "1=" & VlA.ToUpper & vbLf, File.ReadAllText(VmIni))
     End Sub
 
     <Fact>
