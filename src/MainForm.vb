@@ -346,7 +346,7 @@ Partial Public Class MainForm
     'do the comparaison between 2 directories
     Public Function GoCompare(ByVal VpEmpreinteDir As String) As Boolean
         Dim VlSource1 As New DirectoryInfo(cboSource1.Text)
-        Dim VlSource2 As New DirectoryInfo(cboSource2.Text)
+        Dim VlSource2 As DirectoryInfo
         Dim VlFile1 As FileStream
         Dim VlFile1Pos, VlFile2Pos As clsFile
         Dim VlI As Int64
@@ -394,6 +394,8 @@ Partial Public Class MainForm
 
             If VgCancel Then Return False
 
+            ' La source 2 n'est lue qu'ici : la sauvegarde différentielle, comparée à l'empreinte, s'en passe.
+            VlSource2 = New DirectoryInfo(cboSource2.Text)
             GestBar(prgAvance, -1, True)
             StatusText("Arborescence de la source 2...")
             GestBar(prgAvance, CountDirectories(VlSource2, True), False)

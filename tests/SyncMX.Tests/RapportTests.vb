@@ -231,6 +231,7 @@ Public Class RapportTests
         Outils.Fichier(VlS1, "chg.txt", "changé", VmDate.AddDays(1))
         Outils.Fichier(VlS1, "sub/new.txt", "nouveau", VmDate.AddDays(2))
         File.Delete(VlS1 & "sub/old.txt")
+        VmForm.cboSource2.Text = ""  'la source 2 ne sert pas à la sauvegarde
         Sauver("mnuSauvDiffCur", 2, VlOut)
         Assert.Equal({"Terminé !"}, Outils.VgMessages)
         Assert.Equal(File.ReadAllText(Environment.GetFolderPath(Environment.SpecialFolder.Personal) & "/SyncMX/" & VlName & ".xml"), File.ReadAllText(VlOut & VlName & ".xml"))
