@@ -388,9 +388,12 @@ Partial Public Class MainForm
                                       VlSource1.FullName.Replace(":", "").Replace("\", "").Replace("/", "") & ".xml"), _
                           FileMode.Create)
             VlWrite1 = New XmlTextWriter(VlFile1, Nothing)
-            VlSerialize.Serialize(VlWrite1, VmListe1)
-            VlWrite1.Close()
-            VlFile1.Close()
+            Try
+                VlSerialize.Serialize(VlWrite1, VmListe1)
+            Finally
+                VlWrite1.Close()
+                VlFile1.Close()
+            End Try
 
             If VgCancel Then Return False
 
@@ -411,10 +414,12 @@ Partial Public Class MainForm
             ' snapshot file.
             VlReader.XmlResolver = Nothing
 
-            VmListe2 = VlSerialize.Deserialize(VlReader)
-
-            VlReader.Close()
-            VlFile1.Close()
+            Try
+                VmListe2 = VlSerialize.Deserialize(VlReader)
+            Finally
+                VlReader.Close()
+                VlFile1.Close()
+            End Try
         End If
 
         'Begin comparaison
