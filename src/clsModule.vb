@@ -333,8 +333,13 @@ Public Class clsModule
         'Clients UNIQUES => Hérité de Web,
         'et donc forcément incapable d'écrire simultanément dans le fichier cible
         MainForm.VgMe.StatusText("Téléchargement en cours")
+        'Le client ne mène qu'un téléchargement à la fois : attendre la fin du précédent (l'historique)
+        While VgClient.IsBusy
+            Application.DoEvents()
+        End While
         Try
-            VgClient.DownloadFileAsync(VpURI, Application.StartupPath & VpOutput)
+            'Le nom du fichier suit le téléchargement jusqu'à ClientDownloadFileCompleted
+            VgClient.DownloadFileAsync(VpURI, Application.StartupPath & VpOutput, VpOutput)
         Catch
             'Gestion d'erreurs prévue en amont !
         End Try
@@ -356,9 +361,14 @@ Public Class clsModule
 
         MainForm.VgMe.prgAvance.Visible = False
         MainForm.VgMe.VgBar.ShowInTaskbar = False
+        If e.Error IsNot Nothing Or e.Cancelled Then
+            MainForm.VgMe.StatusText("Téléchargement échoué")
+            Return
+        End If
         MainForm.VgMe.StatusText("Téléchargement terminé")
 
-        If File.Exists(Application.StartupPath & CgUpDFile) Then
+        'Seul SyncMX.new lance l'updater : l'historique passe par le même client
+        If e.UserState = CgUpDFile And File.Exists(Application.StartupPath & CgUpDFile) Then
             'Date de modification : Contrôle
             File.SetLastWriteTimeUtc(Application.StartupPath & CgUpDFile, VgRemoteDate)
             'Attente libération fichier

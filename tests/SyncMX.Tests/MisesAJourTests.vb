@@ -24,25 +24,42 @@ Public Class MisesAJourTests
         Outils.Fichier(VmSite, "upload/SyncMX/" & VpRel, VpText, Date.UtcNow)
     End Sub
 
-    'Vérification explicite (menu ?) puis attente de la fin du téléchargement de l'historique
-    Private Sub Verifier(ByVal VpForm As MainForm)
-        Outils.Cliquer(VpForm, "mnuUpdates")
-        While clsModule.VgClient.IsBusy
+    'L'action lance un téléchargement : attente de sa fin, traitée par SyncMX (abonné avant le test)
+    Private Sub Telecharger(ByVal VpAction As Action)
+        Dim VlFini As Boolean = False
+        Dim VlFin As ComponentModel.AsyncCompletedEventHandler = Sub() VlFini = True
+        AddHandler clsModule.VgClient.DownloadFileCompleted, VlFin
+        VpAction()
+        While Not VlFini
             Application.DoEvents()
         End While
+        RemoveHandler clsModule.VgClient.DownloadFileCompleted, VlFin
+    End Sub
+
+    'Vérification explicite (menu ?) puis attente de la fin du téléchargement de l'historique
+    Private Sub Verifier(ByVal VpForm As MainForm)
+        Telecharger(Sub() Outils.Cliquer(VpForm, "mnuUpdates"))
     End Sub
 
     <Fact>
     Public Sub J18_Plus_recente_a_jour_ou_serveur_injoignable()
-        Dim VlForm As MainForm = Outils.Demarrer()
+        Dim VlForm As MainForm = Outils.Demarrer(), VlNew As String = Outils.VgDir & "/SyncMX.new"
         Publier("Updates/Historique.txt", "v2 : corrections")
+        'Un SyncMX.new d'une mise à jour passée : ni l'historique ni un échec ne le lancent
+        File.WriteAllText(VlNew, "ancien")
+        File.SetLastWriteTimeUtc(VlNew, #1/1/2010#)
 
         Publier("Updates/TimeStamp.txt", "2099-01-01 00:00:00")
         Verifier(VlForm)
         Assert.True(clsModule.VgTray.Visible)
         Assert.Equal(#1/1/2099#, clsModule.VgRemoteDate)
         Assert.Equal("v2 : corrections", File.ReadAllText(Outils.VgDir & "/Historique.txt"))
-        clsModule.VgTray.Visible = False  'la bulle se referme
+        Assert.Equal(#1/1/2010#, File.GetLastWriteTimeUtc(VlNew))
+        'Clic sur la bulle, SyncMX.new absent du serveur
+        Telecharger(Sub() Outils.Appel(clsModule.VgTray, "OnBalloonTipClicked", EventArgs.Empty))
+        Assert.Equal("Téléchargement échoué", VlForm.StatusTextGet)
+        Assert.NotEqual(#1/1/2099#, File.GetLastWriteTimeUtc(VlNew))
+        File.Delete(VlNew)
 
         Publier("Updates/TimeStamp.txt", "2000-01-01 00:00:00")
         Outils.Repondre(Outils.Bouton(DialogResult.OK))
