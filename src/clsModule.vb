@@ -72,8 +72,8 @@ Public Class clsModule
                             <MarshalAs(UnmanagedType.LPStr)> ByVal lpString As String, _
                             <MarshalAs(UnmanagedType.LPStr)> ByVal lpFileName As String) As Integer
 
-    Public Declare Function OpenIcon Lib "user32" (ByVal hwnd As Long) As Long
-    Public Declare Function SetForegroundWindow Lib "user32" (ByVal hwnd As Long) As Long
+    Public Declare Function OpenIcon Lib "user32" (ByVal hwnd As IntPtr) As Integer
+    Public Declare Function SetForegroundWindow Lib "user32" (ByVal hwnd As IntPtr) As Integer
 #End Region
 
 #Region "Methods"

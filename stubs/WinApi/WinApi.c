@@ -223,9 +223,9 @@ unsigned short GlobalDeleteAtom(unsigned short VpAtome)
 
 /* ===== user32 : aucune fenêtre d'un autre processus n'est joignable ici ===== */
 
-int64_t OpenIcon(int64_t VpHwnd) { return 0; }
-int64_t SetForegroundWindow(int64_t VpHwnd) { return 0; }
-int PostMessageA(int64_t VpHwnd, int VpMsg, int VpWParam, int VpLParam) { return 0; }
+int OpenIcon(void *VpHwnd) { return 0; }
+int SetForegroundWindow(void *VpHwnd) { return 0; }
+int PostMessageA(void *VpHwnd, unsigned VpMsg, intptr_t VpWParam, intptr_t VpLParam) { return 0; }
 
 /* ===== shell32 : copie de fichiers ===== */
 
