@@ -65,6 +65,8 @@ Public Class clsFileCopy
 
     Private Declare Unicode Function SHFileOperation Lib "shell32.dll" (ByRef lpFileOp As SHFILEOPSTRUCT) As Integer
 
+    Private Declare Function DestroyIcon Lib "user32" (ByVal hIcon As IntPtr) As Integer
+
     Private Shared _ShFile As SHFILEOPSTRUCT
 
     ''' <summary>
@@ -95,7 +97,10 @@ Public Class clsFileCopy
         'get icon
         sh = SHGetFileInfo(sPath, 0, oShinfo, CUShort(Marshal.SizeOf(oShinfo)), SHGFI_ICON Or SHGFI_SMALLICON)
         ' If the shell finds no icon, hIcon stays zero and Icon.FromHandle throws.
-        Return Icon.FromHandle(oShinfo.hIcon)
+        ' Icon.FromHandle ne possède pas le handle du shell : en garder une copie, puis le libérer.
+        Dim oIcon As Icon = CType(Icon.FromHandle(oShinfo.hIcon).Clone, Icon)
+        DestroyIcon(oShinfo.hIcon)
+        Return oIcon
     End Function
 
 End Class

@@ -323,7 +323,7 @@ int SHFileOperation(SHFILEOPSTRUCTW *VpOp)
 /* ===== shell32 : icône d'un fichier ===== */
 
 /* Icône vide (transparente) 16x16, faite une fois par libgdiplus comme GdipCreateHICONFromBitmap
-   (Icon.FromHandle la copie sans la détruire, elle peut donc servir à chaque appel) */
+   (SyncMX en garde une copie ; DestroyIcon la laisse, elle sert à chaque appel) */
 static void *VgIcone;
 
 void *SHGetFileInfo(const char *VpChemin, uint16_t VpAttributs, void **VpInfo, uint16_t VpTaille,
@@ -350,3 +350,6 @@ void *SHGetFileInfo(const char *VpChemin, uint16_t VpAttributs, void **VpInfo, u
     *VpInfo = VgIcone; /* hIcon, au début de SHFILEINFO */
     return VgIcone;
 }
+
+/* user32 : SHGetFileInfo rend toujours la même icône, gardée pour les appels suivants */
+int DestroyIcon(void *VpIcone) { return 1; }
