@@ -332,11 +332,11 @@ Public Class clsModule
     Public Shared Sub DownloadUpdate(ByVal VpURI As Uri, ByVal VpOutput As String)
         'Clients UNIQUES => Hérité de Web,
         'et donc forcément incapable d'écrire simultanément dans le fichier cible
-        MainForm.VgMe.StatusText("Téléchargement en cours")
         'Le client ne mène qu'un téléchargement à la fois : attendre la fin du précédent (l'historique)
         While VgClient.IsBusy
             Application.DoEvents()
         End While
+        MainForm.VgMe.StatusText("Téléchargement en cours")
         Try
             'Le nom du fichier suit le téléchargement jusqu'à ClientDownloadFileCompleted
             VgClient.DownloadFileAsync(VpURI, Application.StartupPath & VpOutput, VpOutput)
