@@ -215,10 +215,10 @@ Public Class ComparaisonTests
         Assert.StartsWith("Aucun fichier n'a été détecté sur la source 2", Outils.VgMessages(Outils.VgMessages.Count - 2))
         Assert.Equal(0, VlTvw.Nodes.Count)
 
-        'Annuler dès que la lecture a commencé
-        Dim VlTimer As New Timer With {.Interval = 1}
-        AddHandler VlTimer.Tick, Sub() If DirectCast(Outils.Champ(VmForm, "btCancel"), ToolStripItem).Enabled Then VlTimer.Stop() : Outils.Cliquer(VmForm, "btCancel")
-        VlTimer.Start()
+        'Annuler dès que la barre de progression de la lecture paraît
+        Dim VlBar As Control = Outils.Champ(VmForm, "prgAvance")
+        Dim VlAnnuler As EventHandler = Sub() If VlBar.Visible Then RemoveHandler VlBar.VisibleChanged, VlAnnuler : Outils.Cliquer(VmForm, "btCancel")
+        AddHandler VlBar.VisibleChanged, VlAnnuler
         Comparer(VlDirs)
         Assert.Equal(0, VlTvw.Nodes.Count)
         Assert.False(DirectCast(Outils.Champ(VmForm, "mnuSynchro"), ToolStripItem).Enabled)
