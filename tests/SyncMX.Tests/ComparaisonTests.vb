@@ -1,4 +1,4 @@
-'J5, J6, J10, J11 : comparer, parcourir, synchroniser, enchaîner ; puis les règles dont ils dépendent
+'Comparer, parcourir, synchroniser, enchaîner ; puis les règles dont ils dépendent
 Public Class ComparaisonTests
     Inherits TestsFenetre
 
@@ -46,9 +46,9 @@ Public Class ComparaisonTests
 
 #End Region
 
-#Region "Jobs"
+#Region "Fonctions"
     <Fact>
-    Public Sub J5_Comparer_apparie_marque_et_rapporte()
+    Public Sub Comparer_apparie_marque_et_rapporte()
         Dim VlDirs() As String = Sources()
 
         Comparer(VlDirs, "btCompare")
@@ -67,7 +67,7 @@ Public Class ComparaisonTests
     End Sub
 
     <Fact>
-    Public Sub J6_Parcourir_liste_couleurs_et_filtres()
+    Public Sub Parcourir_liste_couleurs_et_filtres()
         Comparer(Sources)
         Dim VlTvw As TreeView = Outils.Champ(VmForm, "tvwDirectory"), VlLvw As ListView = Outils.Champ(VmForm, "lvwFiles")
         Dim VlNode As TreeNode = VlTvw.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "d")
@@ -93,7 +93,7 @@ Public Class ComparaisonTests
     End Sub
 
     <Fact>
-    Public Sub J10_Synchroniser_partiellement_puis_totalement()
+    Public Sub Synchroniser_partiellement_puis_totalement()
         Dim VlDirs() As String = Sources()
         Outils.Fichier(VlDirs(0), "d/x1.txt", "x", CmT0) : Outils.Fichier(VlDirs(1), "d/x2.txt", "x", CmT0)
         File.WriteAllText(Outils.VgDir & "/SyncMX.cfg", "d\x1.txt:Delete" & vbLf & "d\x2.txt:Delete" & vbLf)
@@ -115,7 +115,7 @@ Public Class ComparaisonTests
     End Sub
 
     <Fact>
-    Public Sub J11_Comparer_et_enchainer_jusqu_a_Termine()
+    Public Sub Comparer_et_enchainer_jusqu_a_Termine()
         Dim VlA() As String = Sources(), VlB() As String = Sources()
         VmForm.cboSource1.Items.AddRange({VlA(0).TrimEnd("/"c), VlB(0).TrimEnd("/"c)})
         VmForm.cboSource2.Items.AddRange({VlA(1).TrimEnd("/"c), VlB(1).TrimEnd("/"c)})

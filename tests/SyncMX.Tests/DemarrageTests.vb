@@ -1,9 +1,9 @@
-'J1, J2, J3 : démarrage, démarrage sur un dossier, seconde instance
+'Démarrage, démarrage sur un dossier, seconde instance
 Public Class DemarrageTests
     Inherits TestsFenetre
 
     <Fact>
-    Public Sub J1_Demarrage_charge_recents_reglages_et_journal()
+    Public Sub Demarrage_charge_recents_reglages_et_journal()
         Dim VlRecent As String = Outils.Dossier()
         File.AppendAllText(Outils.VgDir & "/SyncMX.ini", "[cboSource1]" & vbLf & "1=" & VlRecent & vbLf & "[Recents]" & vbLf & "cboSource1=" & VlRecent & vbLf)
         File.WriteAllText(Outils.VgDir & "/SyncMX.ini", File.ReadAllText(Outils.VgDir & "/SyncMX.ini").Replace("ShowSize=True", "ShowSize=False"))
@@ -19,7 +19,7 @@ Public Class DemarrageTests
     End Sub
 
     <Fact>
-    Public Sub J1_Fichier_requis_introuvable_arrete_le_programme()
+    Public Sub Fichier_requis_introuvable_arrete_le_programme()
         Dim VlCopie As String = Outils.Dossier()
         For Each VlFile As String In Directory.GetFiles(Outils.VgDir)
             File.Copy(VlFile, VlCopie & Path.GetFileName(VlFile))
@@ -41,7 +41,7 @@ Public Class DemarrageTests
     End Sub
 
     <Fact>
-    Public Sub J2_Demarrage_sur_un_dossier()
+    Public Sub Demarrage_sur_un_dossier()
         Dim VlDir As String = Outils.Dossier()
 
         Dim VlForm As MainForm = Outils.Demarrer(VlDir)
@@ -52,7 +52,7 @@ Public Class DemarrageTests
     End Sub
 
     <Fact>
-    Public Sub J3_Message_d_une_seconde_instance()
+    Public Sub Message_d_une_seconde_instance()
         Dim VlForm As MainForm = Outils.Demarrer()
         Dim VlDir As String = Outils.Dossier()
         Dim VlAtom As UShort = GetType(clsInteraction).GetMethod("GlobalAddAtom", Reflection.BindingFlags.Static Or Reflection.BindingFlags.NonPublic).Invoke(Nothing, {VlDir})

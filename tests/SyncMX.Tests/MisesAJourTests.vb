@@ -1,4 +1,4 @@
-'J18 et la dépendance manquante de J1 : le serveur de mises à jour est le stand-in de stubs/UpdateServer, sur la boucle locale
+'Mises à jour et dépendance manquante au démarrage : le serveur de mises à jour est le stand-in de stubs/UpdateServer, sur la boucle locale
 Imports System.Net
 Imports UpdateServer
 
@@ -42,7 +42,7 @@ Public Class MisesAJourTests
     End Sub
 
     <Fact>
-    Public Sub J18_Plus_recente_a_jour_ou_serveur_injoignable()
+    Public Sub Plus_recente_a_jour_ou_serveur_injoignable()
         Dim VlForm As MainForm = Outils.Demarrer(), VlNew As String = Outils.VgDir & "/SyncMX.new"
         Publier("Updates/Historique.txt", "v2 : corrections")
         'Un SyncMX.new d'une mise à jour passée : ni l'historique ni un échec ne le lancent
@@ -75,7 +75,7 @@ Public Class MisesAJourTests
     End Sub
 
     <Fact>
-    Public Sub J1_Dependance_manquante_telechargee()
+    Public Sub Dependance_manquante_telechargee()
         Dim VlDll As String = Outils.VgDir & "/SourceLibrary.dll"
         Directory.CreateDirectory(VmSite & "upload/SyncMX/Lib")
         File.Move(VlDll, VmSite & "upload/SyncMX/Lib/SourceLibrary.dll")

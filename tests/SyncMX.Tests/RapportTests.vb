@@ -1,4 +1,4 @@
-'J12 à J15 : grille du rapport, doublons, Explorer, sauvegarde différentielle
+'Grille du rapport, doublons, Explorer, sauvegarde différentielle
 Public Class RapportTests
     Inherits TestsFenetre
 
@@ -73,7 +73,7 @@ Public Class RapportTests
     End Function
 
     <Fact>
-    Public Sub J12_Grille_double_clic_et_menu()
+    Public Sub Grille_double_clic_et_menu()
         Dim VlS1 As String = Source(1, "a/k.txt", "c/n.txt"), VlS2 As String = Source(0, "c/m.txt", "c/p.txt")
         Dim VlScript As String = "#!/bin/sh" & vbLf & "touch ""$0.lance""" & vbLf
         Outils.Fichier(VlS1, "a/r.sh", VlScript, VmDate.AddDays(1))
@@ -109,7 +109,7 @@ Public Class RapportTests
     End Sub
 
     <Fact>
-    Public Sub J12_Supprimer_les_fichiers_a_copier_1_vers_2_et_2_vers_1()
+    Public Sub Supprimer_les_fichiers_a_copier_1_vers_2_et_2_vers_1()
         Dim VlS1 As String = Source(1, "eq.txt", "k.txt", "r.txt", "q.txt"), VlS2 As String = Source(0, "eq.txt", "r.txt", "q.txt", "m.txt")
         File.SetLastWriteTimeUtc(VlS1 & "q.txt", VmDate.AddDays(-1))
         Comparer(VlS1, VlS2)
@@ -169,7 +169,7 @@ Public Class RapportTests
     End Sub
 
     <Fact>
-    Public Sub J13_Doublons_de_la_source_1()
+    Public Sub Doublons_de_la_source_1()
         Dim VlS1 As String = Source(0, "a/x.txt", "b/x.txt", "e/u.txt")
         VmForm.cboSource1.Text = VlS1
         Outils.Cliquer(VmForm, "mnuDoublons1")
@@ -201,7 +201,7 @@ Public Class RapportTests
     End Sub
 
     <Fact>
-    Public Sub J14_Explorer_le_dossier_choisi()
+    Public Sub Explorer_le_dossier_choisi()
         Comparer(Source(1, "a/f.txt"), Source(0, "a/f.txt"))
         VmTree.SelectedNode = Noeud("a")
         Dim VlS1 As String = "Explorer : " & VmForm.cboSource1.Text & "a\", VlS2 As String = "Explorer : " & VmForm.cboSource2.Text & "a\"
@@ -220,7 +220,7 @@ Public Class RapportTests
     End Function
 
     <Fact>
-    Public Sub J15_Sauvegarde_differentielle_de_la_source_1()
+    Public Sub Sauvegarde_differentielle_de_la_source_1()
         Dim VlS1 As String = Source(0, "keep.txt", "chg.txt", "sub/old.txt"), VlName As String = VlS1.Replace("/", "")
         Comparer(VlS1, Source(0, "keep.txt", "chg.txt", "sub/old.txt"))
         Outils.Fichier(VlS1, "gros.txt", New String("x"c, 9999), VmDate)
@@ -246,7 +246,7 @@ Public Class RapportTests
     End Sub
 
     <Fact>
-    Public Sub J15_Tout_et_source_sans_empreinte()
+    Public Sub Tout_et_source_sans_empreinte()
         Dim VlA As String = Source(0, "a.txt"), VlB As String = Source(0, "b.txt"), VlC As String = Source(0, "c.txt")
         Comparer(VlA, Source(0, "a.txt"))
         Comparer(VlB, Source(0, "b.txt"))

@@ -1,4 +1,4 @@
-'J4, J16, J17, J19, J20 : sources et récents, options, panneaux, aide, fenêtre
+'Sources et récents, options, panneaux, aide, fenêtre
 Public Class ReglagesTests
     Inherits TestsFenetre
 
@@ -39,7 +39,7 @@ Public Class ReglagesTests
     End Sub
 
     <Fact>
-    Public Sub J4_Sources_et_recents()
+    Public Sub Sources_et_recents()
         Dim VlX As String = Outils.Dossier(), VlY As String = Outils.Dossier(), VlA As String = VlX & "a", VlB As String = VlY & "b"
         File.AppendAllText(VmIni, "[cboSource1]" & vbLf & "1=" & VlX & vbLf & "[cboSource2]" & vbLf & "1=" & VlY & vbLf)
         Outils.Fichier(VlA & "/", "a.txt", "a", Date.UtcNow)
@@ -78,7 +78,7 @@ Public Class ReglagesTests
     End Sub
 
     <Fact>
-    Public Sub J16_Options_sauvegardees_appliquees_et_rechargees()
+    Public Sub Options_sauvegardees_appliquees_et_rechargees()
         'HKEY_CLASSES_ROOT : registre machine de Mono, ici dans /tmp
         Dim VlReg As String = Outils.Dossier()
         Environment.SetEnvironmentVariable("MONO_REGISTRY_PATH", VlReg)
@@ -88,7 +88,7 @@ Public Class ReglagesTests
         Outils.Fichier(VlB, "a.txt", "bb", Date.UtcNow.AddDays(1))
         Dim VlForm As MainForm = Outils.Demarrer()
 
-        'Cases inversées (sauf CheckForUpdate et RestoreSize, vu par J20), décalage -3, tolérance 5, critère de taille
+        'Cases inversées (sauf CheckForUpdate et RestoreSize, vu par le test de la fenêtre), décalage -3, tolérance 5, critère de taille
         Regler(VlForm, Sub(VpDlg)
                            For Each VlCtl As Object In Outils.Champ(VpDlg, "grpOptions").Controls
                                If TypeOf VlCtl Is CheckBox AndAlso VlCtl.Tag <> "CheckForUpdate" AndAlso VlCtl.Tag <> "RestoreSize" Then VlCtl.Checked = Not VlCtl.Checked
@@ -120,7 +120,7 @@ Public Class ReglagesTests
     End Sub
 
     <Fact>
-    Public Sub J17_Journal_et_panneaux()
+    Public Sub Journal_et_panneaux()
         Dim VlForm As MainForm = Outils.Demarrer(), VlLog As TextBox = Outils.Champ(VlForm, "txtLog")
         clsModule.LOGWrite("Ligne de fin")
         Dim VlVus = Function() String.Join(" ", {"grpRule", "grpReport", "grpLog"}.Where(Function(n) Outils.Champ(VlForm, n).Visible))
@@ -140,7 +140,7 @@ Public Class ReglagesTests
     End Sub
 
     <Fact>
-    Public Sub J19_A_propos_et_aide()
+    Public Sub A_propos_et_aide()
         File.WriteAllText(Outils.VgDir & "/Historique.txt", "Historique v1")
         Dim VlVu As String = "", VlForm As MainForm = Outils.Demarrer()
         Outils.Repondre(Sub(VpDlg)
@@ -162,7 +162,7 @@ Public Class ReglagesTests
     End Sub
 
     <Fact>
-    Public Sub J20_Fenetre_restauree_et_Quitter()
+    Public Sub Fenetre_restauree_et_Quitter()
         File.WriteAllText(VmIni, File.ReadAllText(VmIni).Replace("RestoreSize=False", "RestoreSize=True"))
         Dim VlForm As MainForm = Outils.Demarrer()
         VlForm.Size = New Size(800, 600)

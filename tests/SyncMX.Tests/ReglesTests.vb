@@ -1,4 +1,4 @@
-'J7, J8, J9 : règle du fichier, règles de répertoire, actions immédiates
+'Règle du fichier, règles de répertoire, actions immédiates
 Public Class ReglesTests
     Inherits TestsFenetre
 
@@ -42,7 +42,7 @@ Public Class ReglesTests
 #End Region
 
     <Fact>
-    Public Sub J7_Regle_du_fichier_rapport_et_regle_permanente()
+    Public Sub Regle_du_fichier_rapport_et_regle_permanente()
         'Panneau Règle du fichier : la règle du fichier choisi est cochée
         Noeud("")
         Outils.Appel(VmForm, "BtRuleActivate", Nothing, Nothing)
@@ -68,7 +68,7 @@ Public Class ReglesTests
     End Sub
 
     <Fact>
-    Public Sub J8_Regles_globale_locale_et_permanente_de_repertoire()
+    Public Sub Regles_globale_locale_et_permanente_de_repertoire()
         'Règle globale sur sub et ses sous-répertoires
         Noeud("sub")
         Outils.Repondre(Outils.Bouton(DialogResult.Yes))
@@ -92,7 +92,7 @@ Public Class ReglesTests
     End Sub
 
     <Fact>
-    Public Sub J9_Actions_immediates()
+    Public Sub Actions_immediates()
         'Dates égales : le fichier 1 prend la date du 2 (liste, puis arbre récursif)
         Noeud("")
         Outils.Cliquer(VmForm, "mnuEqualTicks")
