@@ -64,9 +64,9 @@ Partial Public Class MainForm
 
     'receive interaction command
     Protected Overrides Sub WndProc(ByRef m As System.Windows.Forms.Message)
-        ' Message 1024 carries interaction data in LParam. All other messages must still reach the
+        ' The CgInteraction message carries interaction data in LParam. All other messages must still reach the
         ' base handler.
-        If m.Msg = 1024 Then
+        If m.Msg = CgInteraction Then
             VmInteraction.BuildMessage(m.LParam)
         Else
             MyBase.WndProc(m)
@@ -504,7 +504,7 @@ Partial Public Class MainForm
         GestBar(prgAvance, -1, True)
         lvwFiles.Items.Clear()
         tvwDirectory.Nodes.Clear()
-        tvwDirectory.Nodes.Add("Racine")
+        tvwDirectory.Nodes.Add(CgRacine)
 
         'Start with this side
         tvwDirectory.Tag = 0
@@ -645,7 +645,7 @@ Partial Public Class MainForm
         VgBar.ShowInTaskbar = False
         lvwFiles.Items.Clear()
         tvwDirectory.Nodes.Clear()
-        tvwDirectory.Nodes.Add("Racine")
+        tvwDirectory.Nodes.Add(CgRacine)
 
         'Start with this side
         tvwDirectory.Tag = VpTag
@@ -1096,7 +1096,7 @@ Partial Public Class MainForm
         ' numbering must stay without gaps.
         Do
             ' The buffer holds 512 characters; a longer stored path comes back truncated.
-            GetPrivateProfileString(VpCbo.Name, VlKey.ToString, "", VlIni, VlIni.Capacity, Application.StartupPath & "\SyncMX.ini")
+            GetPrivateProfileString(VpCbo.Name, VlKey.ToString, "", VlIni, VlIni.Capacity, Application.StartupPath & CgINIFile)
             If VlIni.ToString = "" Then Exit Do
             VpCbo.Items.Add(VlIni.ToString)
             VlKey += 1
@@ -1109,7 +1109,7 @@ Partial Public Class MainForm
         Dim VlIni As New StringBuilder(512)
 
         Do
-            GetPrivateProfileString(VpCbo.Name, VlKey.ToString, "", VlIni, VlIni.Capacity, Application.StartupPath & "\SyncMX.ini")
+            GetPrivateProfileString(VpCbo.Name, VlKey.ToString, "", VlIni, VlIni.Capacity, Application.StartupPath & CgINIFile)
             If VlIni.ToString = "" Then Exit Do
 
             ' The comparison ignores case and a match ends the search. With no match, VlKey ends on
@@ -1117,12 +1117,12 @@ Partial Public Class MainForm
             If VlIni.ToString.ToUpper = VpCbo.Text.ToUpper Then VlExist = True : Exit Do Else VlKey += 1
         Loop
 
-        If VlExist = False Then WritePrivateProfileString(VpCbo.Name, VlKey.ToString, VpCbo.Text, Application.StartupPath & "\SyncMX.ini")
+        If VlExist = False Then WritePrivateProfileString(VpCbo.Name, VlKey.ToString, VpCbo.Text, Application.StartupPath & CgINIFile)
     End Sub
 
     Private Sub DeleteRecents(ByVal VpCbo As FlatComboBox)
         ' A Nothing key deletes the whole section from the INI file.
-        WritePrivateProfileString(VpCbo.Name, Nothing, Nothing, Application.StartupPath & "\SyncMX.ini")
+        WritePrivateProfileString(VpCbo.Name, Nothing, Nothing, Application.StartupPath & CgINIFile)
         VpCbo.Items.Clear()
         ' Index 0 must be this placeholder, because choosing index 0 opens the folder browser.
         VpCbo.Items.Add("Sélectionner...")
@@ -1230,8 +1230,8 @@ Partial Public Class MainForm
     Public Sub MainFormFormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs)
         ' The last pair is stored under Recents, which MainFormLoad reads back when LoadRecents is
         ' set.
-        WritePrivateProfileString("Recents", cboSource1.Name, cboSource1.Text, Application.StartupPath & "\SyncMX.ini")
-        WritePrivateProfileString("Recents", cboSource2.Name, cboSource2.Text, Application.StartupPath & "\SyncMX.ini")
+        WritePrivateProfileString(CgRecent, cboSource1.Name, cboSource1.Text, Application.StartupPath & CgINIFile)
+        WritePrivateProfileString(CgRecent, cboSource2.Name, cboSource2.Text, Application.StartupPath & CgINIFile)
 
         'Keep the size of the window
         If Options.VgSettings.RestoreSize Then
@@ -1284,9 +1284,9 @@ Partial Public Class MainForm
             btSynchroP.Enabled = False
             btSynchroT.Enabled = False
         ElseIf Options.VgSettings.LoadRecents Then
-            GetPrivateProfileString("Recents", cboSource1.Name, "", VlIni, VlIni.Capacity, Application.StartupPath & "\SyncMX.ini")
+            GetPrivateProfileString(CgRecent, cboSource1.Name, "", VlIni, VlIni.Capacity, Application.StartupPath & CgINIFile)
             cboSource1.Text = VlIni.ToString
-            GetPrivateProfileString("Recents", cboSource2.Name, "", VlIni, VlIni.Capacity, Application.StartupPath & "\SyncMX.ini")
+            GetPrivateProfileString(CgRecent, cboSource2.Name, "", VlIni, VlIni.Capacity, Application.StartupPath & CgINIFile)
             cboSource2.Text = VlIni.ToString
         End If
 
@@ -1739,7 +1739,7 @@ Partial Public Class MainForm
     End Sub
 
     Public Sub MnuTopicsActivate(ByVal sender As Object, ByVal e As EventArgs)
-        Help.ShowHelp(Me, Application.StartupPath & "\SyncMX.chm")
+        Help.ShowHelp(Me, Application.StartupPath & CgCHMFile)
     End Sub
 
     Public Sub BtLogActivate(ByVal sender As Object, ByVal e As EventArgs)
@@ -1753,7 +1753,7 @@ Partial Public Class MainForm
     End Sub
 
     Public Sub MnuDeleteLogActivate(ByVal sender As Object, ByVal e As EventArgs)
-        File.Delete(Application.StartupPath & "\SyncMX.log")
+        File.Delete(Application.StartupPath & CgLOGFile)
         txtLog.Text = ""
     End Sub
 
