@@ -454,17 +454,15 @@ Partial Public Class MainForm
 
                 If String.Equals(VlFile1Pos.Path, VlFile2Pos.Path, VlCodeCasse) Then
                     If Options.VgSettings.Critere = Options.eCritere.DateModification Then
-                        ' Ticks are 100 ns, so 36000000000 ticks is one hour and TimeOffset shifts
-                        ' source 2 by whole hours, while 10000000 ticks is one second, so
-                        ' TimeTolerance is in seconds. Example: offset 1, tolerance 2, file 1 at
-                        ' 12:00:00 and file 2 at 10:59:59 gives a difference of 1 s, inside ±2 s,
-                        ' so both become Equal.
-                        Dim VlTry As Int64 = VlFile1Pos.DateModif.Ticks - (VlFile2Pos.DateModif.Ticks + (36000000000 * VlTimeOffset))
+                        ' TimeOffset shifts source 2 by whole hours and TimeTolerance is in seconds.
+                        ' Example: offset 1, tolerance 2, file 1 at 12:00:00 and file 2 at 10:59:59
+                        ' gives a difference of 1 s, inside ±2 s, so both become Equal.
+                        Dim VlDelta As Int64 = VlFile1Pos.DateModif.Ticks - (VlFile2Pos.DateModif.Ticks + (TimeSpan.TicksPerHour * VlTimeOffset))
 
-                        If VlTry < CLng(-10000000 * Options.VgSettings.TimeTolerance) Then
+                        If VlDelta < -TimeSpan.TicksPerSecond * Options.VgSettings.TimeTolerance Then
                             VlFile1Pos.Etat = clsFile.EgStatus.LessRecent
                             VlFile2Pos.Etat = clsFile.EgStatus.MostRecent
-                        ElseIf VlTry > CLng(10000000 * Options.VgSettings.TimeTolerance) Then
+                        ElseIf VlDelta > TimeSpan.TicksPerSecond * Options.VgSettings.TimeTolerance Then
                             VlFile1Pos.Etat = clsFile.EgStatus.MostRecent
                             VlFile2Pos.Etat = clsFile.EgStatus.LessRecent
                         Else

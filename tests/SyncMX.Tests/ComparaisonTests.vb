@@ -140,6 +140,7 @@ Public Class ComparaisonTests
     <InlineData(0, 0, 2, -3, 1, 1, clsFile.EgStatus.LessRecent)>
     <InlineData(0, 1, 2, 3599, 1, 1, clsFile.EgStatus.Equal)>
     <InlineData(0, 1, 0, 0, 1, 1, clsFile.EgStatus.LessRecent)>
+    <InlineData(0, 0, 3600, 3600, 1, 1, clsFile.EgStatus.Equal)>
     <InlineData(1, 0, 2, -60, 5, 3, clsFile.EgStatus.MostRecent)>
     <InlineData(1, 0, 2, 60, 3, 5, clsFile.EgStatus.LessRecent)>
     <InlineData(1, 0, 2, 60, 4, 4, clsFile.EgStatus.Equal)>
