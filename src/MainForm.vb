@@ -1145,11 +1145,11 @@ Partial Public Class MainForm
         If VpR1 Then
             StatusText("Copie des fichiers de 1 vers 2...")
             ' Paths are strings here because BuildArrays ran without the report flag.
-            clsFile.CopyFiles(DirectCast(VlFiles12.ToArray(Type.GetType("System.String")), String()), cboSource1.Text, cboSource2.Text)
+            clsFile.CopyFiles(DirectCast(VlFiles12.ToArray(GetType(String)), String()), cboSource1.Text, cboSource2.Text)
         End If
         If VpR2 Then
             StatusText("Copie des fichiers de 2 vers 1...")
-            clsFile.CopyFiles(DirectCast(VlFiles21.ToArray(Type.GetType("System.String")), String()), cboSource2.Text, cboSource1.Text)
+            clsFile.CopyFiles(DirectCast(VlFiles21.ToArray(GetType(String)), String()), cboSource2.Text, cboSource1.Text)
         End If
         If VpR3 Then
             StatusText("Supprime les fichiers sur 1...")

@@ -93,9 +93,8 @@ Public Class clsFileCopy
     Public Shared Function GetIcon(ByVal sPath As String) As Icon
         Dim oShinfo As SHFILEINFO
         oShinfo = New SHFILEINFO
-        Dim sh As IntPtr
         'get icon
-        sh = SHGetFileInfo(sPath, 0, oShinfo, CUShort(Marshal.SizeOf(oShinfo)), SHGFI_ICON Or SHGFI_SMALLICON)
+        SHGetFileInfo(sPath, 0, oShinfo, CUShort(Marshal.SizeOf(oShinfo)), SHGFI_ICON Or SHGFI_SMALLICON)
         ' If the shell finds no icon, hIcon stays zero and Icon.FromHandle throws.
         ' Icon.FromHandle ne possède pas le handle du shell : en garder une copie, puis le libérer.
         Dim oIcon As Icon = CType(Icon.FromHandle(oShinfo.hIcon).Clone, Icon)

@@ -485,7 +485,7 @@ Public Class clsModule
         Dim VlRule As String
         Dim VlCasse As StringComparison
 
-        VlCasse = CInt(IIf(Options.VgSettings.Casse, StringComparison.Ordinal, StringComparison.OrdinalIgnoreCase))
+        VlCasse = IIf(Options.VgSettings.Casse, StringComparison.Ordinal, StringComparison.OrdinalIgnoreCase)
 
         If Not File.Exists(Application.StartupPath & CgRulesFile) Then Return clsFile.EgRule.Unknown
         VpRdr = New StreamReader(Application.StartupPath & CgRulesFile)
