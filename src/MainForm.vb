@@ -143,12 +143,12 @@ Partial Public Class MainForm
     End Function
 
     Private Sub FileDeleteAll(ByVal VpListe As ArrayList, ByVal Vp12 As Boolean)
-        For Each VmFile As clsFile In VpListe
+        For Each VlFile As clsFile In VpListe
             ' Vp12 True means the files are on source 1. Each file is dropped from both lists,
             ' since it may be in either.
-            clsFile.SecureDelete(IIf(Vp12, cboSource1.Text, cboSource2.Text) + VmFile.Path)
-            VmListe1.Remove(VmFile)
-            VmListe2.Remove(VmFile)
+            clsFile.SecureDelete(IIf(Vp12, cboSource1.Text, cboSource2.Text) + VlFile.Path)
+            VmListe1.Remove(VlFile)
+            VmListe2.Remove(VlFile)
         Next
     End Sub
 
@@ -204,14 +204,14 @@ Partial Public Class MainForm
         VlParent = tvwDirectory.Nodes(0)
 
         ' The last element is the file name, so only folder parts are walked.
-        For VmIdx As Int32 = 0 To VlPath.Length - 2
-            VlNode = SearchNode(VlParent, VlPath(VmIdx))
+        For VlIdx As Int32 = 0 To VlPath.Length - 2
+            VlNode = SearchNode(VlParent, VlPath(VlIdx))
             If VlNode Is Nothing Then
                 'Sub-directories are differents
-                For VmI As Int32 = VmIdx To VlPath.Length - 2
+                For VlI As Int32 = VlIdx To VlPath.Length - 2
                     ' From the first missing folder on, every remaining level is new and is
                     ' created here.
-                    VlParent = VlParent.Nodes.Add(VlPath(VmI))
+                    VlParent = VlParent.Nodes.Add(VlPath(VlI))
 
                     If Not VpDoublonMode Then
                         If VpFile.Etat <> clsFile.EgStatus.Equal Then
@@ -830,25 +830,25 @@ Partial Public Class MainForm
                             Optional ByVal VpForReport As Boolean = False)
         Dim VlObj As Object
 
-        For Each VmFile As clsFile In VpListe
+        For Each VlFile As clsFile In VpListe
             ' In report mode the lists hold clsFile objects, which the grid and CountBytes need.
             ' Otherwise they hold relative path strings, which CopyFiles receives as String().
-            VlObj = IIf(VpForReport, VmFile, VmFile.Path)
+            VlObj = IIf(VpForReport, VlFile, VlFile.Path)
 
             ' Copy sends this side's file to the other side when it is MostRecent or OnlyMe, and
             ' pulls the other side's copy otherwise. KeepLessRecent does the reverse. DoNothing
             ' and Unknown add nothing.
-            Select Case VmFile.Rule
+            Select Case VlFile.Rule
                 Case clsFile.EgRule.Copy
-                    If VmFile.Etat = clsFile.EgStatus.MostRecent Or _
-                        VmFile.Etat = clsFile.EgStatus.OnlyMe Then
+                    If VlFile.Etat = clsFile.EgStatus.MostRecent Or _
+                        VlFile.Etat = clsFile.EgStatus.OnlyMe Then
                         VpFiles12.Add(VlObj)
                     Else
                         VpFiles21.Add(VlObj)
                     End If
                 Case clsFile.EgRule.KeepLessRecent
-                    If VmFile.Etat = clsFile.EgStatus.MostRecent Or _
-                        VmFile.Etat = clsFile.EgStatus.OnlyMe Then
+                    If VlFile.Etat = clsFile.EgStatus.MostRecent Or _
+                        VlFile.Etat = clsFile.EgStatus.OnlyMe Then
                         VpFiles21.Add(VlObj)
                     Else
                         VpFiles12.Add(VlObj)
@@ -896,7 +896,7 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub ReportSection(ByVal VpTitle As String, ByVal VpCollec As ArrayList, ByVal VpSourceConcerned As String)
-        Dim VmCell As SourceGrid2.Cells.Real.Cell
+        Dim VlCell As SourceGrid2.Cells.Real.Cell
 
         'Create a model to handle click
         Dim MyEvents As New SourceGrid2.BehaviorModels.CustomEvents
@@ -912,10 +912,10 @@ Partial Public Class MainForm
             For Each VlFile In VpCollec
                 grdReport.Rows.Insert(grdReport.RowsCount)
 
-                VmCell = New SourceGrid2.Cells.Real.Cell(VlFile.Path)
-                VmCell.Tag = VpSourceConcerned
-                VmCell.Behaviors.Add(MyEvents)
-                grdReport(grdReport.RowsCount - 1, 0) = VmCell
+                VlCell = New SourceGrid2.Cells.Real.Cell(VlFile.Path)
+                VlCell.Tag = VpSourceConcerned
+                VlCell.Behaviors.Add(MyEvents)
+                grdReport(grdReport.RowsCount - 1, 0) = VlCell
 
                 If Options.VgSettings.ShowSize Then
                     grdReport(grdReport.RowsCount - 1, 1) = New SourceGrid2.Cells.Real.Cell((VlFile.Size \ 1024).ToString & " Ko")
@@ -927,32 +927,32 @@ Partial Public Class MainForm
     'Header of grid layout
     Private Sub ReportHeader(ByVal VpFiles12 As ArrayList, Optional ByVal VpFiles21 As ArrayList = Nothing, _
                              Optional ByVal VpDelFiles1 As ArrayList = Nothing, Optional ByVal VpDelFiles2 As ArrayList = Nothing)
-        Dim VmCell As SourceGrid2.Cells.Real.Cell
+        Dim VlCell As SourceGrid2.Cells.Real.Cell
         Dim MyEvents As New SourceGrid2.BehaviorModels.CustomEvents
         AddHandler MyEvents.Click, AddressOf CellMouseClick
 
         With grdReport
             .Rows.Insert(0)
 
-            VmCell = New SourceGrid2.Cells.Real.Cell("Total des fichiers concernés")
-            VmCell.BackColor = Color.LightBlue
-            VmCell.Behaviors.Add(MyEvents)
-            grdReport(0, 0) = VmCell
+            VlCell = New SourceGrid2.Cells.Real.Cell("Total des fichiers concernés")
+            VlCell.BackColor = Color.LightBlue
+            VlCell.Behaviors.Add(MyEvents)
+            grdReport(0, 0) = VlCell
 
-            VmCell = New SourceGrid2.Cells.Real.Cell("Taille")
-            VmCell.BackColor = Color.LightBlue
-            VmCell.Behaviors.Add(MyEvents)
-            grdReport(0, 1) = VmCell
+            VlCell = New SourceGrid2.Cells.Real.Cell("Taille")
+            VlCell.BackColor = Color.LightBlue
+            VlCell.Behaviors.Add(MyEvents)
+            grdReport(0, 1) = VlCell
 
             .Rows.Insert(1)
             If VpFiles21 IsNot Nothing Then
                 ' The count covers copies both ways and deletions on both sides. The volume below
                 ' covers the copies only.
-                VmCell = New SourceGrid2.Cells.Real.Cell((VpFiles12.Count + VpFiles21.Count + VpDelFiles1.Count + VpDelFiles2.Count).ToString & " fichiers à synchroniser")
+                VlCell = New SourceGrid2.Cells.Real.Cell((VpFiles12.Count + VpFiles21.Count + VpDelFiles1.Count + VpDelFiles2.Count).ToString & " fichiers à synchroniser")
             Else
-                VmCell = New SourceGrid2.Cells.Real.Cell(VpFiles12.Count.ToString & " groupes recensés")
+                VlCell = New SourceGrid2.Cells.Real.Cell(VpFiles12.Count.ToString & " groupes recensés")
             End If
-            grdReport(1, 0) = VmCell
+            grdReport(1, 0) = VlCell
 
             'count total volume...
             If VpFiles21 IsNot Nothing Then
@@ -963,8 +963,8 @@ Partial Public Class MainForm
                 VmVolume = WriteBytes(VpFiles12)
             End If
 
-            VmCell = New SourceGrid2.Cells.Real.Cell(VmVolume)
-            grdReport(1, 1) = VmCell
+            VlCell = New SourceGrid2.Cells.Real.Cell(VmVolume)
+            grdReport(1, 1) = VlCell
         End With
     End Sub
 
@@ -1008,7 +1008,7 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub ShowDoublons(ByRef VpDoublons As ArrayList, ByVal VpMax As Int32)
-        Dim VmCell As SourceGrid2.Cells.Real.Cell
+        Dim VlCell As SourceGrid2.Cells.Real.Cell
         Dim VlAdd As Boolean = True
 
         'Create a model to handle right click
@@ -1036,10 +1036,10 @@ Partial Public Class MainForm
                 For Each VlDoublon In VpDoublons
                     If VlDoublon.Groupe.Count = VlI Then
                         .Rows.Insert(.RowsCount)
-                        VmCell = New SourceGrid2.Cells.Real.Cell(VlDoublon.GetDoublon(0).Path)
-                        VmCell.Tag = VlDoublon
-                        VmCell.Behaviors.Add(MyEvents)
-                        grdReport(.RowsCount - 1, 0) = VmCell
+                        VlCell = New SourceGrid2.Cells.Real.Cell(VlDoublon.GetDoublon(0).Path)
+                        VlCell.Tag = VlDoublon
+                        VlCell.Behaviors.Add(MyEvents)
+                        grdReport(.RowsCount - 1, 0) = VlCell
 
                         If Options.VgSettings.ShowSize Then
                             grdReport(.RowsCount - 1, 1) = New SourceGrid2.Cells.Real.Cell((VlDoublon.Size \ 1024).ToString & " Ko")

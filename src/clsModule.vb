@@ -385,8 +385,8 @@ Public Class clsModule
         Dim VlListe() As String
         If VpListe.Count > 0 Then
             VlListe = New String(0) {}
-            For Each VpFile As clsFile In VpListe
-                VlListe(UBound(VlListe)) = VpFile.Nom.ToUpper
+            For Each VlFile As clsFile In VpListe
+                VlListe(UBound(VlListe)) = VlFile.Nom.ToUpper
                 ReDim Preserve VlListe(UBound(VlListe) + 1)
             Next
             ReDim Preserve VlListe(UBound(VlListe) - 1)
@@ -459,28 +459,28 @@ Public Class clsModule
     End Sub
 
     Public Shared Sub RemoveFromPermanentRules(ByVal VpFile As String)
-        Dim VgReader As StreamReader
-        Dim VgWriter As StreamWriter
+        Dim VlReader As StreamReader
+        Dim VlWriter As StreamWriter
         If Not File.Exists(Application.StartupPath & CgRulesFile) Then Exit Sub
-        VgReader = New StreamReader(Application.StartupPath & CgRulesFile)
-        VgWriter = New StreamWriter(Application.StartupPath & "\cfg.tmp")
-        While Not VgReader.EndOfStream
-            Dim VlStr As String = VgReader.ReadLine
+        VlReader = New StreamReader(Application.StartupPath & CgRulesFile)
+        VlWriter = New StreamWriter(Application.StartupPath & "\cfg.tmp")
+        While Not VlReader.EndOfStream
+            Dim VlStr As String = VlReader.ReadLine
             If VlStr.Contains(":") Then
                 If VlStr.Substring(0, VlStr.IndexOf(":")) <> VpFile Then
-                    VgWriter.WriteLine(VlStr)
+                    VlWriter.WriteLine(VlStr)
                 End If
             End If
         End While
-        VgWriter.Flush()
-        VgWriter.Close()
-        VgReader.Close()
+        VlWriter.Flush()
+        VlWriter.Close()
+        VlReader.Close()
         File.Delete(Application.StartupPath & CgRulesFile)
         File.Move(Application.StartupPath & "\cfg.tmp", Application.StartupPath & CgRulesFile)
     End Sub
 
     Public Shared Function GetProperRule(ByVal VpFile As String) As clsFile.EgRule
-        Dim VpRdr As StreamReader
+        Dim VlRdr As StreamReader
         Dim VlLine() As String
         Dim VlRule As String
         Dim VlCasse As StringComparison
@@ -488,9 +488,9 @@ Public Class clsModule
         VlCasse = IIf(Options.VgSettings.Casse, StringComparison.Ordinal, StringComparison.OrdinalIgnoreCase)
 
         If Not File.Exists(Application.StartupPath & CgRulesFile) Then Return clsFile.EgRule.Unknown
-        VpRdr = New StreamReader(Application.StartupPath & CgRulesFile)
-        While Not VpRdr.EndOfStream
-            Dim VlStr As String = VpRdr.ReadLine
+        VlRdr = New StreamReader(Application.StartupPath & CgRulesFile)
+        While Not VlRdr.EndOfStream
+            Dim VlStr As String = VlRdr.ReadLine
             If VlStr.Contains(":") Then
                 VlLine = VlStr.Split(":"c)
                 If VlLine.Length = 2 AndAlso String.Equals(VlLine(0), VpFile, VlCasse) Then
@@ -504,27 +504,27 @@ Public Class clsModule
                 VlRule = VlLine(VlLine.Length - 1)
 
                 If VlRule = "DoNothing" Then
-                    VpRdr.Close()
+                    VlRdr.Close()
                     Return clsFile.EgRule.DoNothing
                 End If
                 If VlRule = "Delete" Then
-                    VpRdr.Close()
+                    VlRdr.Close()
                     Return clsFile.EgRule.Delete
                 End If
                 If VlRule = "Copy" Then
-                    VpRdr.Close()
+                    VlRdr.Close()
                     Return clsFile.EgRule.Copy
                 End If
                 If VlRule = "KeepLessRecent" Then
-                    VpRdr.Close()
+                    VlRdr.Close()
                     Return clsFile.EgRule.KeepLessRecent
                 End If
 
-                VpRdr.Close()
+                VlRdr.Close()
                 Return clsFile.EgRule.Copy
             End If
         End While
-        VpRdr.Close()
+        VlRdr.Close()
         Return clsFile.EgRule.Unknown
     End Function
 
